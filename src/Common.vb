@@ -4,12 +4,12 @@ Imports System.Data.SqlClient
 
 ''' <summary>
 ''' configValues is shared state filled by UploadFiles: 0 site root, 1 library path, 2 temp folder
-''' name, 3 drive, 4 web path.
+''' name, 3 root, 4 web path.
 ''' </summary>
 Public Class Common
     Private Shared configValues() As String
     Private Shared fullFilepath As String
-    Public Shared fsPath As String = "C:\Temp\"
+    Public Shared fsPath As String = My.Settings.TempFolder
 
     ''' <summary>
     ''' Must run after UploadFiles has filled configValues. It recreates in the library each file's
@@ -18,8 +18,8 @@ Public Class Common
     Private Shared Sub CreateFolder()
         Dim subpath = ""
         Dim fileArray() As String 'Array of Files from fsPath
-        ' "c:\" + "temp" + "\" gives "c:\temp\", the same folder as fsPath.
-        fileArray = Directory.GetFiles(configValues(3) + configValues(2) + "\", "*.*", SearchOption.AllDirectories)
+        ' "C:\" + "Temp" + "\" gives "C:\Temp\", the same folder as fsPath.
+        fileArray = Directory.GetFiles(configValues(3) + configValues(2) + Path.DirectorySeparatorChar, "*.*", SearchOption.AllDirectories)
         Dim oSite As New SPSite(configValues(0))
         Dim oSWeb As SPWeb = oSite.OpenWeb(configValues(4))
         oSWeb.AllowUnsafeUpdates = True
@@ -68,9 +68,9 @@ Public Class Common
         m = fullPath.Length
         i = fileName.Length
 
-        ' Only lengths are used, so fullPath must start with drive, folder name and "\". For
-        ' example, "c:\temp\a\b.doc" becomes "a\b.doc", then "a\", then "a/".
-        fullPath = fullPath.Remove(0, l + 3)
+        ' Only lengths are used, so fullPath must start with root and folder name. For example,
+        ' "C:\Temp\a\b.doc" becomes "\a\b.doc", then "\a\", then "/a/".
+        fullPath = fullPath.Remove(0, configValues(3).Length + l)
         m = fullPath.Length
         fullPath = fullPath.Remove(m - i, i)
         fullPath = fullPath.Replace("\", "/")
@@ -112,10 +112,11 @@ Public Class Common
         ReDim configValues(4)
         configValues(0) = sitetree(0) & "//" & sitetree(2)
         configValues(1) = dicParameters("CurrentNodePath")
-        configValues(2) = "temp"
-        ' Together with element 2 this must name the fsPath folder, because RelativeUrlToFolder1
-        ' strips by these lengths.
-        configValues(3) = "c:\"
+        ' fsPath without its root and final separator, "Temp" for "C:\Temp\".
+        configValues(2) = fsPath.Substring(Path.GetPathRoot(fsPath).Length).TrimEnd(Path.DirectorySeparatorChar)
+        ' The root of fsPath, "C:\" for "C:\Temp\". Together with element 2 this names the fsPath
+        ' folder, because RelativeUrlToFolder1 strips by these lengths.
+        configValues(3) = Path.GetPathRoot(fsPath)
         configValues(4) = dicParameters("ParentNodePath")
         Dim filename As String
         Dim subpath = ""

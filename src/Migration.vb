@@ -16,10 +16,6 @@ Public Class Migration
     Dim filepathlen As Integer
     Dim fullFilepath As String
     Dim fiCount As Integer
-    ''' <summary>
-    ''' Root for downloaded folders; it must end with "\".
-    ''' </summary>
-    Dim fsPath As String = "C:\Temp\"
     Dim configValues As String()
 
     Private WithEvents BackWorker As BackgroundWorker
@@ -152,10 +148,10 @@ Public Class Migration
             ' The stored path is appended as is, so the Exchange path text must end with "/" to
             ' form a valid URL.
             Dim ExFilePath As String = txtExchangePath.Text.Trim + alCheckedExMailFolders(i).ToString
-            ' Example: "Public/Docs" gives "C:\Temp\Public\Docs\". The trailing backslash matters
+            ' Example: "Public/Docs" gives "C:\Temp\Public\Docs\". The trailing separator matters
             ' because file names are appended directly.
-            Dim TempFolderPath As String = fsPath + alCheckedExMailFolders(i).ToString + "\"
-            TempFolderPath = TempFolderPath.Replace("/", "\")
+            Dim TempFolderPath As String = Common.fsPath + alCheckedExMailFolders(i).ToString + Path.DirectorySeparatorChar
+            TempFolderPath = TempFolderPath.Replace("/"c, Path.DirectorySeparatorChar)
 
             Dim di2 As New DirectoryInfo(TempFolderPath)
             Dim diar1 As FileInfo()

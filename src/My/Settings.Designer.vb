@@ -43,6 +43,15 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("C:\Temp\")> _
+        Public ReadOnly Property TempFolder() As String
+            Get
+                Return CType(Me("TempFolder"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 
