@@ -69,7 +69,7 @@ Public Class MigrationTests
         Assert.Equal(1, Click(form.btnSP))
         Assert.Equal(1, Click(form.btnAddMetaData))
         Assert.False(form.PictureBox1.Visible)
-        Assert.Equal(1, Application.OpenForms.Count)
+        Assert.Empty(Application.OpenForms.OfType(Of AddMetaData)())
     End Sub
 
     <Fact>

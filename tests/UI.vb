@@ -38,8 +38,11 @@ Friend Module UI
         Return folder
     End Function
 
-    ''' <summary>The main form as the program makes it, the default instance, new and shown.</summary>
+    ''' <summary>The main form as the program makes it, the default instance, new and shown alone.</summary>
     Friend Function ShowMigration(Optional ByVal url As String = "", Optional ByVal password As String = "pass") As Migration
+        For Each left As Form In Application.OpenForms.OfType(Of Form)().ToList()
+            left.Dispose()
+        Next
         Global.SPMigration.My.MyProject.Forms.Migration = Nothing
         Dim form As Migration = Global.SPMigration.My.MyProject.Forms.Migration
         form.txtExchangePath.Text = url
