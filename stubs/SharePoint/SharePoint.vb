@@ -58,13 +58,6 @@ Namespace Microsoft.SharePoint
             Next
             Throw New FileNotFoundException("No web at " & url)
         End Function
-
-        ''' <summary>Local path of an absolute, server-relative or web-relative URL.</summary>
-        Friend Function MapPath(ByVal web As SPWeb, ByVal url As String) As String
-            If url.Contains("://") Then url = Uri.UnescapeDataString(New Uri(url).AbsolutePath)
-            If Not url.StartsWith("/") Then url = web.ServerRelativeUrl.TrimEnd("/"c) & "/" & url
-            Return IO.Path.Combine(Folder, url.Trim("/"c).Replace("/"c, IO.Path.DirectorySeparatorChar))
-        End Function
     End Class
 
     Public Class SPWeb
@@ -112,15 +105,18 @@ Namespace Microsoft.SharePoint
         End Property
 
         Public Function GetFolder(ByVal url As String) As SPFolder
-            Return New SPFolder(Me, site.MapPath(Me, url))
+            Return New SPFolder(Me, MapPath(url))
         End Function
 
         Public Function GetFile(ByVal url As String) As SPFile
-            Return New SPFile(site.MapPath(Me, url))
+            Return New SPFile(MapPath(url))
         End Function
 
+        ''' <summary>Local path of an absolute, server-relative or web-relative URL.</summary>
         Friend Function MapPath(ByVal url As String) As String
-            Return site.MapPath(Me, url)
+            If url.Contains("://") Then url = Uri.UnescapeDataString(New Uri(url).AbsolutePath)
+            If Not url.StartsWith("/") Then url = ServerRelativeUrl.TrimEnd("/"c) & "/" & url
+            Return IO.Path.Combine(site.Folder, url.Trim("/"c).Replace("/"c, IO.Path.DirectorySeparatorChar))
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
