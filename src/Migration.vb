@@ -158,15 +158,14 @@ Public Class Migration
             Dim dra As FileInfo
 
             ' Empties the folder's previous run first, so the upload sees only this run's files.
-            ' Only files are deleted, and the non-recursive Delete needs the folder to hold no
-            ' subfolders.
+            ' Only its files are deleted: its subfolders are the temp folders of ticked subfolders,
+            ' which may already hold this run's downloads.
             If di2.Exists Then
                 'Delete previous seved files in TEMP folder
                 diar1 = di2.GetFiles()
                 For Each dra In diar1
                     dra.Delete()
                 Next
-                di2.Delete()
             End If
             'Create Temp folder
             CreateFolder(TempFolderPath)

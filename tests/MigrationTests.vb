@@ -59,6 +59,22 @@ Public Class MigrationTests
     End Sub
 
     <Fact>
+    Public Sub SavingTwiceWithASubfolderTickedBeforeItsParentKeepsBothFoldersFiles()
+        Dim form As Migration = ShowMigration(ExchangeUrl())
+        Dim temp As String = Path.Combine(NewWorkspace(), "temp")
+        Click(form.btnSPBrowse)
+        Dim hr As TreeNode = form.treeExPublicFolder.Nodes(1)
+        NodeByText(hr.Nodes, "Policies").Checked = True
+        hr.Checked = True
+        Click(form.btnSP)
+        File.WriteAllText(Path.Combine(temp, "HR", "stale.doc"), "")
+        Click(form.btnSP)
+        Assert.True(File.Exists(Path.Combine(temp, "HR", "handbook.doc")))
+        Assert.True(File.Exists(Path.Combine(temp, "HR", "Policies", "travel.pdf")))
+        Assert.False(File.Exists(Path.Combine(temp, "HR", "stale.doc")))
+    End Sub
+
+    <Fact>
     Public Sub MoveStopsWithoutTempFolderOrSharePointNode()
         Dim form As Migration = ShowMigration()
         NewWorkspace()
