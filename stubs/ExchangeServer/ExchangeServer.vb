@@ -14,7 +14,6 @@ Public Module ExchangeServer
     Public Sub Main(ByVal args As String())
         Dim listener As New HttpListener()
         listener.Prefixes.Add("http://127.0.0.1:" & args(0) & "/")
-        listener.AuthenticationSchemes = AuthenticationSchemes.Basic
         listener.Start()
         Console.WriteLine("Serving " & args(1) & " on http://127.0.0.1:" & args(0) & "/")
         While True
@@ -29,9 +28,11 @@ Public Module ExchangeServer
     End Sub
 
     Private Sub Serve(ByVal context As HttpListenerContext, ByVal root As String, ByVal user As String, ByVal password As String)
-        Dim identity As HttpListenerBasicIdentity = TryCast(context.User?.Identity, HttpListenerBasicIdentity)
-        If identity Is Nothing OrElse identity.Name <> user OrElse identity.Password <> password Then
+        ' Basic authentication is checked here: the listener's own challenge, which then waits for
+        ' the next request, loses a request now and then under Mono.
+        If context.Request.Headers("Authorization") <> "Basic " & Convert.ToBase64String(Text.Encoding.UTF8.GetBytes(user & ":" & password)) Then
             context.Response.StatusCode = 401
+            context.Response.AddHeader("WWW-Authenticate", "Basic realm=""Exchange""")
             Return
         End If
         Dim relative As String = Regex.Replace(Uri.UnescapeDataString(context.Request.Url.AbsolutePath), "/+", "/").Trim("/"c)
