@@ -443,15 +443,15 @@ Public Class Migration
                 ' for the whole tree.
                 If i > 1 Then treeExPublicFolder.Nodes(0).TreeView.CheckBoxes = True
                 treeExPublicFolder.Nodes.Add(objFolder.Text, objFolder.Text)
-                ' Passes the top-level index so that all subfolders attach under this node.
-                ListFoldersSub(strURL & "/" & objFolder.Text, sUserID, sPassword, i)
+                ' Passes this top-level node so that its subfolders attach under it.
+                ListFoldersSub(strURL & "/" & objFolder.Text, sUserID, sPassword, treeExPublicFolder.Nodes(CInt(i)))
             End If
         Next
 
     End Sub
 
     'SubFunction
-    Sub ListFoldersSub(ByVal strURL As String, ByVal sUserID As String, ByVal sPassword As String, ByVal index As Integer)
+    Sub ListFoldersSub(ByVal strURL As String, ByVal sUserID As String, ByVal sPassword As String, ByVal parentNode As TreeNode)
         Dim colFolders, objFolder
         Dim i As Object
         Dim DOMin As MSXML.DOMDocument = CreateObject("MSXML2.DomDocument.6.0")
@@ -514,14 +514,14 @@ Public Class Migration
             objFolder = colFolders.nextNode
             If objFolder IsNot Nothing Then
                 Debug.Print(objFolder.Text)
-                treeExPublicFolder.Nodes(index).TreeView.CheckBoxes = True
-                ' Every descendant, at any depth, is added directly under top-level node index, so
-                ' deeper folders appear flattened under their top-level folder.
-                treeExPublicFolder.Nodes(index).Nodes.Add(objFolder.Text, objFolder.Text)
+                parentNode.TreeView.CheckBoxes = True
+                ' Each folder is added under its parent folder's node, so a node's path is the
+                ' folder's path on the server.
+                Dim folderNode As TreeNode = parentNode.Nodes.Add(objFolder.Text, objFolder.Text)
 
                 ' One synchronous SEARCH request per folder, recursing until a folder reports no
                 ' visible subfolders.
-                ListFoldersSub(strURL & "/" & objFolder.Text, sUserID, sPassword, index)
+                ListFoldersSub(strURL & "/" & objFolder.Text, sUserID, sPassword, folderNode)
             End If
         Next
 

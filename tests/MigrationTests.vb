@@ -18,8 +18,9 @@ Public Class MigrationTests
     Public Sub ListsExchangeFoldersOnLoadAndOnBrowse()
         Dim form As Migration = ShowMigration(ExchangeUrl())
         Assert.Equal({"Finance", "HR", "Projects"}, NodeTexts(form.treeExPublicFolder.Nodes))
-        ' Descendants stand flat under their top-level folder.
-        Assert.Equal({"Forms", "Leave", "Policies"}, NodeTexts(form.treeExPublicFolder.Nodes(1).Nodes))
+        ' Each folder stands under its own parent folder.
+        Assert.Equal({"Forms", "Policies"}, NodeTexts(form.treeExPublicFolder.Nodes(1).Nodes))
+        Assert.Equal({"Leave"}, NodeTexts(form.treeExPublicFolder.Nodes(1).Nodes(0).Nodes))
         Assert.True(form.treeExPublicFolder.CheckBoxes)
 
         form.txtExchnagePassword.Text = "wrong"
@@ -40,6 +41,7 @@ Public Class MigrationTests
         Dim hr As TreeNode = form.treeExPublicFolder.Nodes(1)
         hr.Checked = True
         NodeByText(hr.Nodes, "Policies").Checked = True
+        NodeByText(hr.Nodes, "Forms").Nodes(0).Checked = True
         form.treeExPublicFolder.Nodes(0).Checked = True
         form.treeExPublicFolder.Nodes(2).Checked = True
         form.treeExPublicFolder.Nodes(2).Checked = False
@@ -49,6 +51,7 @@ Public Class MigrationTests
         Dim exchange As String = Path.Combine(Samples, "exchange", "public")
         Assert.Equal(File.ReadAllBytes(Path.Combine(exchange, "HR", "handbook.doc")), File.ReadAllBytes(Path.Combine(temp, "HR", "handbook.doc")))
         Assert.True(File.Exists(Path.Combine(temp, "HR", "Policies", "travel.pdf")))
+        Assert.True(File.Exists(Path.Combine(temp, "HR", "Forms", "Leave", "parental.doc")))
         Assert.True(File.Exists(Path.Combine(temp, "Finance", "budget.xlsx")))
         Assert.False(File.Exists(Path.Combine(temp, "HR", "README")))
         Assert.False(Directory.Exists(Path.Combine(temp, "Projects")))
