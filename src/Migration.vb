@@ -64,7 +64,8 @@ Public Class Migration
             Exit Sub
         End If
 
-        If treeSP.SelectedNode Is Nothing Then
+        ' The root node has no parent web to open, so it is no location either.
+        If treeSP.SelectedNode Is Nothing OrElse treeSP.SelectedNode.Parent Is Nothing Then
             MessageBox.Show("Please select sharepoint location")
             Exit Sub
         End If
@@ -78,7 +79,6 @@ Public Class Migration
         Dim dic As New Dictionary(Of String, String)
         dic.Add("URL", txtSPURL.Text)
         dic.Add("CurrentNodePath", treeSP.SelectedNode.Tag)
-        ' The selected node must have a parent; the root node has none.
         dic.Add("ParentNodePath", treeSP.SelectedNode.Parent.Tag)
         BackWorker.RunWorkerAsync(dic)
     End Sub
@@ -90,7 +90,7 @@ Public Class Migration
             Exit Sub
         End If
 
-        If treeSP.SelectedNode Is Nothing Then
+        If treeSP.SelectedNode Is Nothing OrElse treeSP.SelectedNode.Parent Is Nothing Then
             MessageBox.Show("Please select sharepoint location")
             Exit Sub
         End If

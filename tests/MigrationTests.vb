@@ -87,6 +87,11 @@ Public Class MigrationTests
         Directory.CreateDirectory(Common.fsPath)
         Assert.Equal(1, Click(form.btnSP))
         Assert.Equal(1, Click(form.btnAddMetaData))
+        ' The root web is no location either.
+        form.treeSP.SelectedNode = form.treeSP.Nodes(0)
+        Assert.Equal(1, Click(form.btnSP))
+        Assert.Equal(1, Click(form.btnAddMetaData))
+        Assert.Equal("Please select sharepoint location", LastMessage)
         Assert.False(form.PictureBox1.Visible)
         Assert.Empty(Application.OpenForms.OfType(Of AddMetaData)())
     End Sub

@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports System.Threading
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True, MaxParallelThreads:=1)>
@@ -10,6 +11,8 @@ Friend Module UI
     Friend ReadOnly Samples As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "sample"))
     Friend Const SiteUrl As String = "http://sharepoint.example/pages/default.aspx"
     Private port As Integer
+    ''' <summary>The text of the last message box that Click closed.</summary>
+    Friend LastMessage As String
 
     ''' <summary>Starts the Exchange stand-in server over the sample tree once; its public folder URL.</summary>
     Friend Function ExchangeUrl() As String
@@ -64,6 +67,7 @@ Friend Module UI
         Using closer As New Windows.Forms.Timer With {.Interval = 50}
             AddHandler closer.Tick, Sub()
                                         For Each box As Form In Application.OpenForms.OfType(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                            LastMessage = CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
                                             box.Close()
                                             closed += 1
                                         Next
