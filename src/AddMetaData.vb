@@ -64,12 +64,17 @@ Public Class AddMetaData
                 End If
             End If
         Next
+        oSWeb.Dispose()
+        oSite.Dispose()
     End Sub
 
     ''' <summary>
     ''' This runs on the UI thread, so the controls are built here rather than in DoWork.
     ''' </summary>
     Private Sub BackWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackWorker.RunWorkerCompleted
+        If e.Error IsNot Nothing Then
+            MessageBox.Show(e.Error.Message)
+        End If
         CreateControls()
         picLoading.Visible = False
         lblLoading.Visible = False
@@ -98,9 +103,17 @@ Public Class AddMetaData
         Return dicColumnValue
     End Function
     Private Sub btnSave_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
+        ' Emptied first, so that Save can be clicked again after a failed upload.
+        dicColumnValue.Clear()
         IterateThroughControls(Me)
-        ' The temp folder is deleted only after UploadFiles returns without throwing.
-        Common.UploadFiles(dicParameters, dicColumnValue)
+        ' The temp folder is deleted only after UploadFiles returns without throwing; an error is
+        ' shown and the form stays open.
+        Try
+            Common.UploadFiles(dicParameters, dicColumnValue)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+            Exit Sub
+        End Try
         Common.DeleteFolder(Common.fsPath)
         MessageBox.Show("Documents migrated successfully.")
         Me.Close()

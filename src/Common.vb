@@ -55,6 +55,8 @@ Public Class Common
                 End If
             Next
         Next
+        oSWeb.Dispose()
+        oSite.Dispose()
     End Sub
 
     Private Shared Function RelativeUrlToFolder1(ByVal fullPath As String, ByVal fileName As String) As String
@@ -194,6 +196,8 @@ Public Class Common
                 End If
             Next
         Next
+        oSWeb.Dispose()
+        oSite.Dispose()
     End Sub
     ''' <summary>
     ''' Removes the folder and all its contents. A missing folder does nothing.
@@ -204,8 +208,8 @@ Public Class Common
         End If
     End Sub
     ''' <summary>
-    ''' Keys are field names. If Update throws, the exception is swallowed and the caller still
-    ''' checks the file in.
+    ''' Keys are field names. If Update throws, the exception goes on to the caller, which then
+    ''' does not check the file in.
     ''' </summary>
     Private Shared Sub ApplyMetaData(ByVal dicColumns As Dictionary(Of String, String), ByRef listitem As SPListItem)
         For Each kvp As KeyValuePair(Of String, String) In dicColumns
@@ -214,6 +218,7 @@ Public Class Common
         Try
             listitem.Update()
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 End Class

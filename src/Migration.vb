@@ -113,7 +113,11 @@ Public Class Migration
     ''' </summary>
     Private Sub BackWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackWorker.RunWorkerCompleted
         PictureBox1.Visible = False
-        MessageBox.Show("Documents migrated successfully.")
+        If e.Error IsNot Nothing Then
+            MessageBox.Show(e.Error.Message)
+        Else
+            MessageBox.Show("Documents migrated successfully.")
+        End If
     End Sub
 
     Private Sub Migration_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -38,7 +38,8 @@ Public Class SharePointTests
         File.WriteAllText(Path.Combine(workspace, "temp", "top.doc"), "top")
         File.WriteAllText(Path.Combine(workspace, "temp", "Forms", "Leave", "parental.doc"), "first")
 
-        Click(form.btnSP, Function() Not form.PictureBox1.Visible)
+        Assert.Equal(1, Click(form.btnSP, Function() Not form.PictureBox1.Visible))
+        Assert.Equal("Documents migrated successfully.", LastMessage)
         Assert.Equal("top", File.ReadAllText(Library(workspace, "top.doc")))
         Assert.Equal("first", File.ReadAllText(Library(workspace, "Forms", "Leave", "parental.doc")))
         Assert.Equal({"_CheckOutState" & vbTab & "Checked in", "_CheckInComment" & vbTab & "Upload"}, File.ReadAllLines(Library(workspace, "Forms", "Leave", "parental.doc.properties")))
@@ -47,6 +48,11 @@ Public Class SharePointTests
         Click(form.btnSP, Function() Not form.PictureBox1.Visible)
         Assert.Equal("second", File.ReadAllText(Library(workspace, "Forms", "Leave", "parental.doc")))
         Assert.Contains("_CheckOutState" & vbTab & "Checked in", File.ReadAllLines(Library(workspace, "Forms", "Leave", "parental.doc.properties")))
+
+        ' A subsite is no library: the upload fails, and says so.
+        form.treeSP.SelectedNode = NodeByText(form.treeSP.SelectedNode.Parent.Nodes, "Benefits")
+        Assert.Equal(1, Click(form.btnSP, Function() Not form.PictureBox1.Visible))
+        Assert.NotEqual("Documents migrated successfully.", LastMessage)
     End Sub
 
     <Fact>
@@ -56,7 +62,17 @@ Public Class SharePointTests
         Directory.CreateDirectory(Path.Combine(workspace, "temp"))
         File.WriteAllText(Path.Combine(workspace, "temp", "policy.doc"), "policy")
 
+        ' A subsite is no library: its columns can't be read, and the error is shown.
+        Dim policies As TreeNode = form.treeSP.SelectedNode
+        form.treeSP.SelectedNode = NodeByText(policies.Parent.Nodes, "Benefits")
         Dim metaData As AddMetaData = Nothing
+        Assert.Equal(1, Click(form.btnAddMetaData, Function()
+                                                      metaData = Application.OpenForms.OfType(Of AddMetaData)().FirstOrDefault()
+                                                      Return metaData IsNot Nothing AndAlso Not metaData.picLoading.Visible
+                                                  End Function))
+        Assert.False(metaData.btnSave.Visible)
+        metaData.Dispose()
+        form.treeSP.SelectedNode = policies
         Click(form.btnAddMetaData, Function()
                                        metaData = Application.OpenForms.OfType(Of AddMetaData)().FirstOrDefault()
                                        Return metaData IsNot Nothing AndAlso metaData.btnSave.Visible
@@ -65,6 +81,15 @@ Public Class SharePointTests
         Assert.Equal({"Title", "Department", "Review Date", "Owner"}, labels)
         metaData.Controls("txtDepartment").Text = "People"
         metaData.Controls("txtTitle").Text = "Leave"
+
+        ' A value that its column refuses stops the move with the error; the form stays to be
+        ' corrected.
+        metaData.Controls("txtReview Date").Text = "next month"
+        Assert.Equal(1, Click(metaData.btnSave))
+        Assert.NotEqual("Documents migrated successfully.", LastMessage)
+        Assert.DoesNotContain("Title" & vbTab & "Leave", File.ReadAllLines(Library(workspace, "policy.doc.properties")))
+        Assert.True(Directory.Exists(Common.fsPath))
+        metaData.Controls("txtReview Date").Text = "2027-01-31"
 
         Assert.Equal(1, Click(metaData.btnSave))
         Dim item As String() = File.ReadAllLines(Library(workspace, "policy.doc.properties"))

@@ -27,6 +27,7 @@ Namespace Microsoft.SharePoint
     End Enum
 
     Public Class SPSite
+        Implements IDisposable
         Friend ReadOnly Folder As String
         Friend ReadOnly Lines As New List(Of String())
         Private ReadOnly path As String
@@ -58,11 +59,14 @@ Namespace Microsoft.SharePoint
             Next
             Throw New FileNotFoundException("No web at " & url)
         End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 
     Public Class SPWeb
         Implements IDisposable
-        Private ReadOnly site As SPSite
+        Friend ReadOnly site As SPSite
         Public ReadOnly ServerRelativeUrl As String
         Public ReadOnly Title As String
         Public AllowUnsafeUpdates As Boolean
@@ -109,7 +113,7 @@ Namespace Microsoft.SharePoint
         End Function
 
         Public Function GetFile(ByVal url As String) As SPFile
-            Return New SPFile(MapPath(url))
+            Return New SPFile(Me, MapPath(url))
         End Function
 
         ''' <summary>Local path of an absolute, server-relative or web-relative URL.</summary>
@@ -213,16 +217,18 @@ Namespace Microsoft.SharePoint
             If Not Directory.Exists(IO.Path.GetDirectoryName(path)) Then Throw New DirectoryNotFoundException("No folder for " & url)
             If IO.File.Exists(path) AndAlso Not overwrite Then Throw New IOException("A file already exists at " & url)
             IO.File.WriteAllBytes(path, data)
-            Dim file As New SPFile(path)
+            Dim file As New SPFile(web, path)
             file.CheckOut()
             Return file
         End Function
     End Class
 
     Public Class SPFile
+        Private ReadOnly web As SPWeb
         Private ReadOnly path As String
 
-        Friend Sub New(ByVal path As String)
+        Friend Sub New(ByVal web As SPWeb, ByVal path As String)
+            Me.web = web
             Me.path = path
         End Sub
 
@@ -234,7 +240,7 @@ Namespace Microsoft.SharePoint
 
         Public ReadOnly Property Item() As SPListItem
             Get
-                Return New SPListItem(path & ".properties")
+                Return New SPListItem(web, path & ".properties")
             End Get
         End Property
 
@@ -255,10 +261,12 @@ Namespace Microsoft.SharePoint
     End Class
 
     Public Class SPListItem
+        Private ReadOnly web As SPWeb
         Private ReadOnly path As String
         Private ReadOnly values As New Dictionary(Of String, String)
 
-        Friend Sub New(ByVal path As String)
+        Friend Sub New(ByVal web As SPWeb, ByVal path As String)
+            Me.web = web
             Me.path = path
             If File.Exists(path) Then
                 For Each line As String In File.ReadAllLines(path)
@@ -279,7 +287,14 @@ Namespace Microsoft.SharePoint
             End Set
         End Property
 
+        ''' <summary>Refuses, as SharePoint does, a date column's value that is no date.</summary>
         Public Sub Update()
+            For Each f As String() In web.site.Lines
+                If f(0) = "field" AndAlso f(1) = web.ServerRelativeUrl AndAlso path.StartsWith(web.MapPath(f(2)) & IO.Path.DirectorySeparatorChar) AndAlso
+                        f(4) = "DateTime" AndAlso Not String.IsNullOrEmpty(Item(f(3))) AndAlso Not Date.TryParse(Item(f(3)), Nothing) Then
+                    Throw New ArgumentException("Invalid date/time value for the column " & f(3) & ".")
+                End If
+            Next
             Dim lines As New List(Of String)
             For Each kvp As KeyValuePair(Of String, String) In values
                 lines.Add(kvp.Key & ControlChars.Tab & kvp.Value)
