@@ -49,7 +49,9 @@ Public Class Migration
         treeSP.ImageIndex = 0
         treeSP.SelectedImageIndex = 0
         treeSP.Nodes.Add(objSPWeb.Title)
-        FillSubWeb(treeSP.Nodes(0), objSPSite.OpenWeb)
+        FillSubWeb(treeSP.Nodes(treeSP.Nodes.Count - 1), objSPWeb)
+        objSPWeb.Dispose()
+        objSPSite.Dispose()
         btnSP.Visible = True
         btnAddMetaData.Visible = True
 

@@ -15,7 +15,9 @@ Public Class SPTreeView
         treeSP.SelectedImageIndex = 0
 
         treeSP.Nodes.Add(siteW.Title)
-        FillSubWeb(treeSP.Nodes(0), siteColl.OpenWeb())
+        FillSubWeb(treeSP.Nodes(treeSP.Nodes.Count - 1), siteW)
+        siteW.Dispose()
+        siteColl.Dispose()
 
 
     End Sub

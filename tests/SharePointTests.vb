@@ -123,6 +123,10 @@ Public Class SharePointTests
             Dim hr As TreeNode = form.treeSP.Nodes(0).Nodes(0)
             Assert.Equal({"Policies", "Announcements", "Benefits"}, NodeTexts(hr.Nodes))
             Assert.Null(hr.Tag)
+            ' A second browse fills its own root.
+            Click(form.btnSPBrowse)
+            Assert.Equal(2, form.treeSP.Nodes(0).Nodes.Count)
+            Assert.Equal({"Human Resources", "Projects"}, NodeTexts(form.treeSP.Nodes(1).Nodes))
         End Using
     End Sub
 End Class
