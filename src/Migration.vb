@@ -311,18 +311,17 @@ Public Class Migration
                                     End If
                                 Catch
                                 End Try
-                            Finally
-                                ' The pointer to the log is shown once, on the last response, if
-                                ' any download failed during this call.
-                                If isErrorHappened = True And i = objNodes.length - 1 Then
-                                    MsgBox("Please view log for errors: " & Application.StartupPath & "\Log.txt")
-                                End If
                             End Try
                         End If
                     End If
                 Next
             End If
         Next
+        ' The pointer to the log is shown once, after the last response, if any download failed
+        ' during this call.
+        If isErrorHappened = True Then
+            MsgBox("Please view log for errors: " & Application.StartupPath & "\Log.txt")
+        End If
 
     End Sub
 
