@@ -66,7 +66,7 @@ Namespace Microsoft.SharePoint
 
     Public Class SPWeb
         Implements IDisposable
-        Friend ReadOnly site As SPSite
+        Private ReadOnly site As SPSite
         Public ReadOnly ServerRelativeUrl As String
         Public ReadOnly Title As String
         Public AllowUnsafeUpdates As Boolean
@@ -289,10 +289,13 @@ Namespace Microsoft.SharePoint
 
         ''' <summary>Refuses, as SharePoint does, a date column's value that is no date.</summary>
         Public Sub Update()
-            For Each f As String() In web.site.Lines
-                If f(0) = "field" AndAlso f(1) = web.ServerRelativeUrl AndAlso path.StartsWith(web.MapPath(f(2)) & IO.Path.DirectorySeparatorChar) AndAlso
-                        f(4) = "DateTime" AndAlso Not String.IsNullOrEmpty(Item(f(3))) AndAlso Not Date.TryParse(Item(f(3)), Nothing) Then
-                    Throw New ArgumentException("Invalid date/time value for the column " & f(3) & ".")
+            For Each list As SPList In web.Lists
+                If path.StartsWith(web.MapPath(list.Title) & IO.Path.DirectorySeparatorChar) Then
+                    For Each field As SPField In list.Fields
+                        If field.Type = SPFieldType.DateTime AndAlso Not String.IsNullOrEmpty(Item(field.Title)) AndAlso Not Date.TryParse(Item(field.Title), Nothing) Then
+                            Throw New ArgumentException("Invalid date/time value for the column " & field.Title & ".")
+                        End If
+                    Next
                 End If
             Next
             Dim lines As New List(Of String)
