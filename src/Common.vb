@@ -36,12 +36,12 @@ Public Class Common
             filestream.Read(filedata, 0, CInt(filestream.Length))
             filestream.Close()
 
-            subpath = RelativeUrlToFolder1(thisfile, filename)
-            Dim folders() As String = SubfolderNames1(subpath)
+            subpath = RelativeUrlToFolder(thisfile, filename)
+            Dim folders() As String = SubfolderNames(subpath)
             Dim index As Integer = 0
             For Each foldername As String In folders
                 Dim spFolder As SPFolder
-                ' The final entry from SubfolderNames1 is an unfilled slot, so the loop stops
+                ' The final entry from SubfolderNames is an unfilled slot, so the loop stops
                 ' before it.
                 If index = folders.Length - 1 Then
                     Exit For
@@ -59,7 +59,7 @@ Public Class Common
         oSite.Dispose()
     End Sub
 
-    Private Shared Function RelativeUrlToFolder1(ByVal fullPath As String, ByVal fileName As String) As String
+    Private Shared Function RelativeUrlToFolder(ByVal fullPath As String, ByVal fileName As String) As String
         'fullPath is from FileDialog
 
         Dim i As Integer
@@ -82,7 +82,7 @@ Public Class Common
     ''' <summary>
     ''' "a/b/" splits into "a", "b" and "", and the result is "a", "a/b", "a/b/" and Nothing.
     ''' </summary>
-    Private Shared Function SubfolderNames1(ByVal fullPath As String) As String()
+    Private Shared Function SubfolderNames(ByVal fullPath As String) As String()
         Dim subpath As String = ""
         Dim d As Char() = New Char() {"/"c}
         Dim tokens() As String = fullPath.Split(d)
@@ -117,7 +117,7 @@ Public Class Common
         ' fsPath without its root and final separator, "Temp" for "C:\Temp\".
         configValues(2) = fsPath.Substring(Path.GetPathRoot(fsPath).Length).TrimEnd(Path.DirectorySeparatorChar)
         ' The root of fsPath, "C:\" for "C:\Temp\". Together with element 2 this names the fsPath
-        ' folder, because RelativeUrlToFolder1 strips by these lengths.
+        ' folder, because RelativeUrlToFolder strips by these lengths.
         configValues(3) = Path.GetPathRoot(fsPath)
         configValues(4) = dicParameters("ParentNodePath")
         Dim filename As String
@@ -142,8 +142,8 @@ Public Class Common
             filestream.Read(filedata, 0, CInt(filestream.Length))
             filestream.Close()
 
-            subpath = RelativeUrlToFolder1(thisfile, filename)
-            Dim folders() As String = SubfolderNames1(subpath)
+            subpath = RelativeUrlToFolder(thisfile, filename)
+            Dim folders() As String = SubfolderNames(subpath)
             ' Characters SharePoint rejects in file names are removed.
             filename = filename.Replace("\", "")
             filename = filename.Replace("/", "")
