@@ -105,8 +105,8 @@ Public Class Migration
     Private Sub BackWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackWorker.DoWork
         ' This runs on a worker thread and must not touch controls. That is why the UI values were
         ' copied into the dictionary beforehand.
-        Dim paperColletion As Dictionary(Of String, String) = CType(e.Argument, Dictionary(Of String, String))
-        Common.UploadFiles(paperColletion, Nothing)
+        Dim dicParameters As Dictionary(Of String, String) = CType(e.Argument, Dictionary(Of String, String))
+        Common.UploadFiles(dicParameters, Nothing)
 
     End Sub
 
@@ -257,24 +257,23 @@ Public Class Migration
                 Dim DisplayName As Object
                 Dim FromEmail As Object
                 Dim xURL As Object
-                Dim hasPKM As Object
+                Dim hasAttachment As Object
 
                 DisplayName = objNodes(i).getElementsByTagName("a:displayname")
                 FromEmail = objNodes(i).getElementsByTagName("d:fromemail")
                 xURL = objNodes(i).getElementsByTagName("a:href")
-                hasPKM = objNodes(i).getElementsByTagName("d:hasattachment")
-                Dim strHasPKM As String = "1"
+                hasAttachment = objNodes(i).getElementsByTagName("d:hasattachment")
+                Dim strHasAttachment As String = "1"
 
                 For j As Integer = 0 To DisplayName.length - 1
                     If DisplayName.ToString = ONode.ToString Then
 
                         DisplayName = DisplayName(j).firstChild.data
-                        strHasPKM = hasPKM.ToString
+                        strHasAttachment = hasAttachment.ToString
 
-                        If strHasPKM.ToString.ToUpper = hasPKM.ToString.ToUpper Then
+                        If strHasAttachment.ToUpper = hasAttachment.ToString.ToUpper Then
                             Dim SiteURL As String = sUri & "/" & DisplayName
-                            Dim oxHR2 As MSXML2.XMLHTTP40 = Nothing
-                            oxHR2 = New MSXML2.XMLHTTP40
+                            Dim oxHR2 As New MSXML2.XMLHTTP40
                             oxHR2.open("GET", SiteURL, False, txtExchnageUserName.Text, txtExchnagePassword.Text)
                             oxHR2.send("")
                             sMultiResponseResult = oxHR2.responseText
