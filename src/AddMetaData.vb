@@ -30,8 +30,7 @@ Public Class AddMetaData
 
     Private Sub BackWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackWorker.DoWork
         Dim dicRConfigValues As Dictionary(Of String, String) = e.Argument
-        Dim strURL As String = ""
-        strURL = dicRConfigValues("URL")
+        Dim strURL As String = dicRConfigValues("URL")
         Dim sitetree() As String = strURL.Split("/")
         Dim oSite As New SPSite(sitetree(0) & "//" & sitetree(2))
         Dim oSWeb As SPWeb = oSite.OpenWeb(dicRConfigValues("ParentNodePath"))
