@@ -105,7 +105,7 @@ Public Class Migration
     Private Sub BackWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackWorker.DoWork
         ' This runs on a worker thread and must not touch controls. That is why the UI values were
         ' copied into the dictionary beforehand.
-        Dim dicParameters As Dictionary(Of String, String) = CType(e.Argument, Dictionary(Of String, String))
+        Dim dicParameters As Dictionary(Of String, String) = e.Argument
         Common.UploadFiles(dicParameters, Nothing)
 
     End Sub
@@ -277,8 +277,7 @@ Public Class Migration
                             oxHR2.open("GET", SiteURL, False, txtExchnageUserName.Text, txtExchnagePassword.Text)
                             oxHR2.send("")
                             sMultiResponseResult = oxHR2.responseText
-                            Dim fileName As String
-                            fileName = DisplayName.ToString
+                            Dim fileName As String = DisplayName.ToString
                             ' On a name clash the counter goes after the extension, so
                             ' "report.doc" becomes "report.doc1". The counter starts at 1 for each
                             ' call and is shared by all items, not kept per name.
@@ -297,8 +296,7 @@ Public Class Migration
                                     wClient.DownloadFile(SiteURL, sFileName + fileName)
                                 End If
                             Catch ex As Exception
-                                Dim sMessage As String = ""
-                                sMessage = sMessage & ("Description : Cannot download File '" & fileName & "'.")
+                                Dim sMessage As String = "Description : Cannot download File '" & fileName & "'."
                                 Try
                                     If sMessage <> "" Then
                                         Using fs As New FileStream(Application.StartupPath & "\Log.txt", FileMode.Append, FileAccess.Write)
