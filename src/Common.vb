@@ -215,10 +215,6 @@ Public Class Common
         For Each kvp As KeyValuePair(Of String, String) In dicColumns
             listitem(kvp.Key) = kvp.Value
         Next
-        Try
-            listitem.Update()
-        Catch ex As Exception
-            Throw
-        End Try
+        listitem.Update()
     End Sub
 End Class
